@@ -1,0 +1,2 @@
+<%@ Control Language="VB" AutoEventWireup="false" Inherits="UserControl_Footer" %>
+<div class="footer">Inventory back office</div>
