@@ -20,7 +20,7 @@ stop() {
 if [ "${1:-}" = stop ]; then stop; exit 0; fi
 stop
 
-packages="mono-fastcgi-server4 nginx-light mariadb-server"
+packages="mono-fastcgi-server4 nginx-light mariadb-server curl"
 missing=$(for p in $packages; do dpkg -s "$p" >/dev/null 2>&1 || echo "$p"; done)
 if [ -n "$missing" ]; then
   apt-get update -q
