@@ -1,0 +1,9 @@
+<%@ Page Language="VB" AutoEventWireup="false" Inherits="Inventory_SearchDocument" %>
+<!DOCTYPE html>
+<html><head><meta charset="utf-8" /><title>SearchDocument</title></head>
+<body>
+    <form id="form1" runat="server">
+        <asp:TextBox ID="txtSearch" runat="server" /> <asp:Button ID="btnSearch" runat="server" Text="Search" />
+        <asp:Label ID="lbResult" runat="server" />
+    </form>
+</body></html>

@@ -1,0 +1,8 @@
+<%@ Page Language="VB" AutoEventWireup="false" Inherits="Inventory_SummaryAddReduceStockAndCost_New" %>
+<!DOCTYPE html>
+<html><head><meta charset="utf-8" /><title>SummaryAddReduceStockAndCost_New</title></head>
+<body>
+    <form id="form1" runat="server">
+        <asp:Label ID="lbResult" runat="server" />
+    </form>
+</body></html>
