@@ -85,11 +85,7 @@ Public Class Inventory_SearchDocument
 End Class
 
 Public Class Inventory_SearchDocumentPrefinish
-    Inherits Inventory_Popup
-
-    Protected Overrides Function Headers() As String()
-        Return {"Document No.", "Date", "Status", "Note"}
-    End Function
+    Inherits Inventory_SearchDocument
 
     Protected Overrides Sub AddRows()
         AddDocuments(4, "DocumentStatus = 2", Request.QueryString("RequestDocumentTypeID"), Request.QueryString("selInvID"))
