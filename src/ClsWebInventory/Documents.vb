@@ -1,4 +1,3 @@
-Imports System.Web.UI.HtmlControls
 Imports MySql.Data.MySqlClient
 Imports POSMySQL.POSControl
 

@@ -1,4 +1,3 @@
-Imports System.Text
 Imports MySql.Data.MySqlClient
 Imports POSMySQL.POSControl
 Imports ClsWebInventory
