@@ -83,21 +83,25 @@ Namespace POSInventoryPOROModule
                                               .InsertStaffID = CInt(row(9)), .UpdateStaffID = CInt(row(10)), .ApproveDocStaffID = CInt(row(11)), .CancelStaffID = CInt(row(12))}
             If Not IsDBNull(row(5)) Then docData.DueDate = CDate(row(5))
 
-            Dim lineNo As Integer = 0
-            For Each line As DataRow In objDB.List("SELECT DocDetailID FROM docdetail WHERE DocumentID = @p0 AND ShopID = @p1 ORDER BY DocDetailID", objCnn, documentID, shopID).Rows
-                lineNo += 1
-                If CInt(line(0)) <> lineNo Then
-                    objDB.sqlExecute("UPDATE docdetail SET DocDetailID = @p3 WHERE DocDetailID = @p2 AND DocumentID = @p0 AND ShopID = @p1", objCnn, documentID, shopID, line(0), lineNo)
-                    objDB.sqlExecute("UPDATE docdetail SET AdjustLinkGroup = @p3 WHERE AdjustLinkGroup = @p2 AND DocumentID = @p0 AND ShopID = @p1", objCnn, documentID, shopID, line(0), lineNo)
+            Dim linesSql As String = "SELECT dd.DocDetailID, IFNULL(dd.AdjustLinkGroup, 0), dd.ProductID, m.MaterialCode, m.MaterialName, dd.UnitID, u.UnitLargeName," &
+                                     " dd.ProductAmount, dd.ProductNetPrice, IFNULL(dd.ExtraText1, ''), IFNULL(dd.ExtraText2, '') FROM docdetail dd" &
+                                     " LEFT JOIN materials m ON m.MaterialID = dd.ProductID LEFT JOIN unitlarge u ON u.UnitLargeID = dd.UnitID" &
+                                     " WHERE dd.DocumentID = @p0 AND dd.ShopID = @p1 ORDER BY dd.DocDetailID"
+            Dim lines As DataTable = objDB.List(linesSql, objCnn, documentID, shopID)
+            Dim renumbered As Boolean = False
+            For lineNo = 1 To lines.Rows.Count
+                Dim oldID As Object = lines.Rows(lineNo - 1)(0)
+                If CInt(oldID) <> lineNo Then
+                    objDB.sqlExecute("UPDATE docdetail SET DocDetailID = @p3 WHERE DocDetailID = @p2 AND DocumentID = @p0 AND ShopID = @p1", objCnn, documentID, shopID, oldID, lineNo)
+                    objDB.sqlExecute("UPDATE docdetail SET AdjustLinkGroup = @p3 WHERE AdjustLinkGroup = @p2 AND DocumentID = @p0 AND ShopID = @p1", objCnn, documentID, shopID, oldID, lineNo)
+                    renumbered = True
                 End If
             Next
+            If renumbered Then lines = objDB.List(linesSql, objCnn, documentID, shopID)
 
-            For Each line As DataRow In objDB.List("SELECT dd.DocDetailID, IFNULL(dd.AdjustLinkGroup, 0), dd.ProductID, m.MaterialCode, m.MaterialName, dd.UnitID, u.UnitLargeName," &
-                                                   " dd.ProductAmount, dd.ProductNetPrice, IFNULL(dd.ExtraText1, ''), IFNULL(dd.ExtraText2, '') FROM docdetail dd" &
-                                                   " JOIN materials m ON m.MaterialID = dd.ProductID LEFT JOIN unitlarge u ON u.UnitLargeID = dd.UnitID" &
-                                                   " WHERE dd.DocumentID = @p0 AND dd.ShopID = @p1 ORDER BY dd.DocDetailID", objCnn, documentID, shopID).Rows
+            For Each line As DataRow In lines.Rows
                 docData.DocDetailList.Add(New DocDetail_Data With {.DocDetailID = CInt(line(0)), .AdjustLinkGroup = CInt(line(1)), .MaterialID = CInt(line(2)),
-                                          .MaterialCode = CStr(line(3)), .MaterialName = CStr(line(4)), .UnitID = CInt(line(5)), .UnitName = line(6).ToString,
+                                          .MaterialCode = line(3).ToString, .MaterialName = line(4).ToString, .UnitID = CInt(line(5)), .UnitName = line(6).ToString,
                                           .Amount = CDec(line(7)), .MaterialNetPrice = CDec(line(8)), .ExtraText1 = CStr(line(9)), .ExtraText2 = CStr(line(10))})
             Next
             Return True
