@@ -21,6 +21,7 @@ Public Class DocumentTests
         Assert.Equal("สร้างเอกสาร", thai.Text("btnCreateDocument"))
         Assert.Equal("สถานะ", thai.Text("lb1"))
         Assert.Contains("value=""" & Now.Year & """>" & (Now.Year + 543) & "<", thai.Options("RdoDocs_DdlYear"))
+        Assert.Contains("<option value=""1"">มกราคม</option>", thai.Options("RdoDues_DdlMonth"))
     End Sub
 
     <Fact>

@@ -39,10 +39,11 @@ Namespace ClsWebInventory
             End Function
 
             Public Shared Function Month(ByVal langID As Integer) As List(Of DropDownListDate_Data)
-                Dim names As Globalization.DateTimeFormatInfo = New Globalization.CultureInfo(If(langID = 2, "th-TH", "en-US")).DateTimeFormat
+                Dim names As String() = If(langID = 2, {"มกราคม", "กุมภาพันธ์", "มีนาคม", "เมษายน", "พฤษภาคม", "มิถุนายน", "กรกฎาคม", "สิงหาคม", "กันยายน", "ตุลาคม", "พฤศจิกายน", "ธันวาคม"},
+                                           New Globalization.CultureInfo("en-US").DateTimeFormat.MonthNames)
                 Dim result As List(Of DropDownListDate_Data) = Empty()
                 For m = 1 To 12
-                    result.Add(New DropDownListDate_Data With {.Value = m, .Text = names.GetMonthName(m)})
+                    result.Add(New DropDownListDate_Data With {.Value = m, .Text = names(m - 1)})
                 Next
                 Return result
             End Function
