@@ -1601,8 +1601,6 @@ Partial Class Inventory_AddReduceStockAndCost_New
 
             DisableButton(docData)
             ShowReport(docData, FocusControl.Initail)
-
-            Response.Redirect("AddReduceStockAndCost_New.aspx?Action=1&DocumentID=" & hdfDocumentID.Value & "&DocumentShopID=" & hdfDocumentShopID.Value & pms_url)
         End If
 
     End Sub
@@ -1784,7 +1782,7 @@ Partial Class Inventory_AddReduceStockAndCost_New
 
 
         Catch ex As Exception
-
+            msgResponse.Text = ex.Message
         End Try
 
     End Sub
