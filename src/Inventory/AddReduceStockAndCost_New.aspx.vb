@@ -997,7 +997,7 @@ Partial Class Inventory_AddReduceStockAndCost_New
             End If
         Else
             lastAverageCostPrice = 0
-            LastStockOnHand_Qty = CDec(0)
+            LastStockOnHand_Qty = 0
         End If
 
 
@@ -1028,8 +1028,8 @@ Partial Class Inventory_AddReduceStockAndCost_New
                 xitem.Value = M_materialUnitLargeList(i).UnitLargeID
                 ddlUnit.Items.Add(xitem)
 
-                costPrice_New = CDec(0.0)
-                unitPrice_New = CDec(0.0)
+                costPrice_New = 0
+                unitPrice_New = 0
 
                 If selUnitID > -1 Then
                     If M_materialUnitLargeList(i).UnitLargeID = selUnitID Then
@@ -1043,7 +1043,7 @@ Partial Class Inventory_AddReduceStockAndCost_New
 
                         hdfStockOnHand.Value = StockOnHand
 
-                        If StockOnHand_Qty > CDec(0) Then
+                        If StockOnHand_Qty > 0 Then
                             '' last cost qty/unit
                             costPrice_New = lastAverageCostPrice / StockOnHand
                         Else
@@ -1074,7 +1074,7 @@ Partial Class Inventory_AddReduceStockAndCost_New
 
                         hdfStockOnHand.Value = StockOnHand
 
-                        If StockOnHand_Qty > CDec(0) Then
+                        If StockOnHand_Qty > 0 Then
                             '' last cost qty/unit
                             costPrice_New = lastAverageCostPrice / StockOnHand
                         Else
@@ -1266,35 +1266,35 @@ Partial Class Inventory_AddReduceStockAndCost_New
                                            ByVal OldPrice As Decimal, ByVal price As Decimal, ByVal discountAmount As Decimal, ByVal discountPercent As Decimal, ByVal vatType As Integer, _
                                            ByVal extra_text1 As String, ByVal extra_text2 As String, ByRef resultText As String) As Boolean
 
-        Dim unitPrice_new As Decimal = CDec(0)
+        Dim unitPrice_new As Decimal = 0
 
-        Dim newAmount As Decimal = CDec(0)
-        Dim unitPrice_old As Decimal = CDec(0)
+        Dim newAmount As Decimal = 0
+        Dim unitPrice_old As Decimal = 0
         Dim newparentDocDetailID As Integer = 0
 
-        Dim unitPrice_temp As Decimal = Decimal.Zero
-        Dim unitPrice_newsubNegative As Decimal = Decimal.Zero
-        Dim newNB As Decimal = Decimal.Zero
-        Dim unitPrice_newsub As Decimal = Decimal.Zero
-        Dim newTotalPrice As Decimal = Decimal.Zero
+        Dim unitPrice_temp As Decimal = 0
+        Dim unitPrice_newsubNegative As Decimal = 0
+        Dim newNB As Decimal = 0
+        Dim unitPrice_newsub As Decimal = 0
+        Dim newTotalPrice As Decimal = 0
 
 
         If LoadNewDocument(Request.QueryString("DocumentShopID"), Request.QueryString("DocumentID"), _
                            Request.QueryString("OldDocumentShopID"), Request.QueryString("OldDocumentID"), resultText) Then
             ''***************** Set Old Amount **************************
             ''**************** Amount = 0 - A0 ************************
-            newAmount = Decimal.Subtract(Decimal.Zero, OldAmount)
+            newAmount = 0 - OldAmount
             ''**************** BB = 0 - B0 *************************
             unitPrice_old = OldPrice
 
             ''************* Check Amount = 0 *************
-            If newAmount = Decimal.Zero Then
-                unitPrice_temp = Decimal.Divide(unitPrice_old, Decimal.One)
-                newTotalPrice = Decimal.Multiply(Decimal.Divide(unitPrice_old, Decimal.One), newAmount)
+            If newAmount = 0 Then
+                unitPrice_temp = unitPrice_old / 1
+                newTotalPrice = (unitPrice_old / 1) * newAmount
             Else
                 ''************** Find BA1 *****************
-                unitPrice_temp = Decimal.Divide(unitPrice_old, newAmount)
-                newTotalPrice = Decimal.Multiply(Decimal.Divide(unitPrice_old, Math.Abs(newAmount)), newAmount)
+                unitPrice_temp = unitPrice_old / newAmount
+                newTotalPrice = (unitPrice_old / Math.Abs(newAmount)) * newAmount
             End If
 
             ''***************** Add Old Amount for Document ******************* 
@@ -1307,13 +1307,13 @@ Partial Class Inventory_AddReduceStockAndCost_New
                                  docData.DocumentID & " and shopid=" & docData.DocumentShopID, objCnn)
                 newparentDocDetailID = docData.DocDetailList.Count
                 ''**************** Add New Amount ****************
-                If Amount = Decimal.Zero Then
+                If Amount = 0 Then
                     newTotalPrice = price
-                    unitPrice_temp = Decimal.Divide(price, Decimal.One)
+                    unitPrice_temp = price / 1
                 Else
-                    unitPrice_temp = Decimal.Divide(price, Amount)
+                    unitPrice_temp = price / Amount
                     ''******************* Find Price **************************
-                    newTotalPrice = Decimal.Multiply(Decimal.Divide(price, Math.Abs(Amount)), Amount)
+                    newTotalPrice = (price / Math.Abs(Amount)) * Amount
                 End If
 
                 ''***************** Add New Amount *******************
@@ -1355,16 +1355,16 @@ Partial Class Inventory_AddReduceStockAndCost_New
         If LoadNewDocument(Request.QueryString("DocumentShopID"), Request.QueryString("DocumentID"), _
                            Request.QueryString("OldDocumentShopID"), Request.QueryString("OldDocumentID"), resultText) Then
 
-            Dim unitPrice_new As Decimal = CDec(0)
-            Dim newTotalPrice As Decimal = CDec(0)
+            Dim unitPrice_new As Decimal = 0
+            Dim newTotalPrice As Decimal = 0
 
             If Amount = 0 Then
                 newTotalPrice = price
-                unitPrice_new = Decimal.Divide(price, Decimal.One)
+                unitPrice_new = price / 1
             Else
-                unitPrice_new = Decimal.Divide(price, Amount)
+                unitPrice_new = price / Amount
                 ''******************* Find Price **************************
-                newTotalPrice = Decimal.Multiply(Decimal.Divide(price, Math.Abs(Amount)), Amount)
+                newTotalPrice = (price / Math.Abs(Amount)) * Amount
             End If
 
             ''***************** Caculate Price ************************
