@@ -1851,39 +1851,37 @@ Partial Class Inventory_AddReduceStockAndCost_New
     End Sub
 
     Protected Sub btnDelete_ServerClick(sender As Object, e As EventArgs) Handles btnDelete.ServerClick
-        Dim Shop As String = ""
-        Dim shopChecks() As Integer
+        Dim checkedLines As String = ""
+        Dim docDetailIds() As Integer
         Dim errorMessage As String = ""
 
-        Shop = Request.Form("chk")
-        Dim shopID As String = ""
-        Dim chkReports As String()
+        checkedLines = Request.Form("chk")
+        Dim checkedItems As String()
         Dim i As Integer
         Dim foundDocument As Boolean
 
-        If Shop <> "" Then
-            shopID = Shop
-            If shopID.IndexOf(",") < 0 Then
-                ReDim shopChecks(-1)
-                ReDim Preserve shopChecks(shopChecks.Length)
-                shopChecks(shopChecks.Length - 1) = shopID
+        If checkedLines <> "" Then
+            If checkedLines.IndexOf(",") < 0 Then
+                ReDim docDetailIds(-1)
+                ReDim Preserve docDetailIds(docDetailIds.Length)
+                docDetailIds(docDetailIds.Length - 1) = checkedLines
             Else
-                chkReports = shopID.Split(","c)
-                ReDim shopChecks(-1)
-                For i = 0 To chkReports.Length - 1
-                    ReDim Preserve shopChecks(shopChecks.Length)
-                    shopChecks(shopChecks.Length - 1) = chkReports(i)
+                checkedItems = checkedLines.Split(","c)
+                ReDim docDetailIds(-1)
+                For i = 0 To checkedItems.Length - 1
+                    ReDim Preserve docDetailIds(docDetailIds.Length)
+                    docDetailIds(docDetailIds.Length - 1) = checkedItems(i)
                 Next
             End If
         Else
-            ReDim shopChecks(-1)
-            ReDim Preserve shopChecks(shopChecks.Length)
+            ReDim docDetailIds(-1)
+            ReDim Preserve docDetailIds(docDetailIds.Length)
         End If
 
-        If shopChecks.Count > 0 Then
+        If docDetailIds.Count > 0 Then
             ''******************** Delete Material ***********************
             If Request.QueryString("Action") = 2 Then
-                If DeleteMaterialInDocDetail(shopChecks, errorMessage) Then
+                If DeleteMaterialInDocDetail(docDetailIds, errorMessage) Then
                     Response.Redirect("AddReduceStockAndCost_New.aspx?Action=2&DocumentID=" & hdfDocumentID.Value & "&DocumentShopID=" & hdfDocumentShopID.Value & pms_url)
                 Else
                     msgResponse.Text = errorMessage
@@ -1893,7 +1891,7 @@ Partial Class Inventory_AddReduceStockAndCost_New
                     ShowReport(docData, FocusControl.Initail)
                 End If
             ElseIf Request.QueryString("Action") = 3 Then
-                If DeleteMaterialInDocDetail(shopChecks, errorMessage) Then
+                If DeleteMaterialInDocDetail(docDetailIds, errorMessage) Then
                     Response.Redirect("AddReduceStockAndCost_New.aspx?Action=2&DocumentID=" & hdfDocumentID.Value & "&DocumentShopID=" & hdfDocumentShopID.Value & pms_url)
                 Else
                     msgResponse.Text = errorMessage
